@@ -84,22 +84,9 @@ Public Class Form1
         Save1.ShowDialog()
         If Save1.FileName = Nothing Then Exit Sub
         WorkingFile = Save1.FileName
-        Dim TempByte As Byte
-        Dim FileLength As Long
-        FileLength = FileLen(txtFile.Text)
-        FileOpen(1, txtFile.Text, OpenMode.Binary)
-        FileOpen(2, WorkingFile, OpenMode.Binary)
-        ' The source is copied byte by byte into the chosen save file, and every fixer then opens
-        ' WorkingFile, so the source itself is not written. Binary mode doesn't truncate, so an
-        ' existing longer target keeps its bytes past FileLength.
-        For I = 1 To FileLength
-            FileGet(1, TempByte, I)
-            FilePut(2, TempByte, I)
-        Next
-        Dim TempI(1) As Integer
-        TempI(0) = 1
-        TempI(1) = 2
-        FileClose(TempI)
+        ' The source is read whole and written as the chosen save file, replacing all it held, and
+        ' every fixer then opens WorkingFile, so the source itself is not written.
+        My.Computer.FileSystem.WriteAllBytes(WorkingFile, My.Computer.FileSystem.ReadAllBytes(txtFile.Text), False)
 
         ' The copy is already written before an option is checked, so it exists even when none is
         ' selected. The first checked option wins.
@@ -473,7 +460,7 @@ SkipConversion:
             ' assignment.
             TempUint = ((TempByte1 * 256) + TempByte2) + 4992
             TempByte2 = TempUint \ 256
-            TempByte1 = TempUint - (TempUint \ 256 * 256)
+            TempByte1 = TempUint - ((TempUint \ 256) * 256)
             FilePut(1, TempByte1, HeaderPointer(I))
             FilePut(1, TempByte2, HeaderPointer(I) + 1)
         Next
@@ -495,7 +482,7 @@ SkipConversion:
                     TempUint = TempUint + 1 + (TempLong - 1) + 4992
             End Select
             TempByte2 = TempUint \ 256
-            TempByte1 = TempUint - (TempUint \ 256 * 256)
+            TempByte1 = TempUint - ((TempUint \ 256) * 256)
             FilePut(1, TempByte1, TempLong)
             FilePut(1, TempByte2, TempLong + 1)
         Next
@@ -529,7 +516,7 @@ SkipConversion:
             ' which throws on the UInteger assignment.
             TempUint = ((TempByte2 * 256) + TempByte1) - 4992
             TempByte1 = TempUint \ 256
-            TempByte2 = TempUint - (TempUint \ 256 * 256)
+            TempByte2 = TempUint - ((TempUint \ 256) * 256)
             FilePut(1, TempByte1, HeaderPointer(I))
             FilePut(1, TempByte2, HeaderPointer(I) + 1)
         Next
@@ -552,7 +539,7 @@ SkipConversion:
                     TempUint = 65535 - ((TempLong - 1) - (TempUint - 4992))
             End Select
             TempByte1 = TempUint \ 256
-            TempByte2 = TempUint - (TempUint \ 256 * 256)
+            TempByte2 = TempUint - ((TempUint \ 256) * 256)
             FilePut(1, TempByte1, TempLong)
             FilePut(1, TempByte2, TempLong + 1)
         Next
@@ -606,7 +593,7 @@ SkipConversion:
             ' address instead of 4992.
             TempUint = ((TempByte1 * 256) + TempByte2) + TempLong2
             TempByte2 = TempUint \ 256
-            TempByte1 = TempUint - (TempUint \ 256 * 256)
+            TempByte1 = TempUint - ((TempUint \ 256) * 256)
             FilePut(1, TempByte1, HeaderPointer(I))
             FilePut(1, TempByte2, HeaderPointer(I) + 1)
         Next
@@ -625,7 +612,7 @@ SkipConversion:
                     TempUint = TempUint + 1 + (TempLong - 1) + TempLong2
             End Select
             TempByte2 = TempUint \ 256
-            TempByte1 = TempUint - (TempUint \ 256 * 256)
+            TempByte1 = TempUint - ((TempUint \ 256) * 256)
             FilePut(1, TempByte1, TempLong)
             FilePut(1, TempByte2, TempLong + 1)
         Next
@@ -716,7 +703,7 @@ SkipConversion:
                 TempUint = ((TempByte2 * 256) + TempByte1) - TempLong2
             End If
             TempByte1 = TempUint \ 256
-            TempByte2 = TempUint - (TempUint \ 256 * 256)
+            TempByte2 = TempUint - ((TempUint \ 256) * 256)
             FilePut(1, TempByte1, HeaderPointer(I))
             FilePut(1, TempByte2, HeaderPointer(I) + 1)
         Next
@@ -737,7 +724,7 @@ SkipConversion:
                     TempUint = 65535 - ((TempLong - 1) - (TempUint - TempLong2))
             End Select
             TempByte1 = TempUint \ 256
-            TempByte2 = TempUint - (TempUint \ 256 * 256)
+            TempByte2 = TempUint - ((TempUint \ 256) * 256)
             FilePut(1, TempByte1, TempLong)
             FilePut(1, TempByte2, TempLong + 1)
         Next
@@ -862,7 +849,7 @@ SkipConversion:
                 TempUint = TempUint + 3
             End If
             TempByte1 = TempUint \ 256
-            TempByte2 = TempUint - (TempUint \ 256 * 256)
+            TempByte2 = TempUint - ((TempUint \ 256) * 256)
             FilePut(2, TempByte1, HeaderPointer(I))
             FilePut(2, TempByte2, HeaderPointer(I) + 1)
         Next
@@ -926,7 +913,7 @@ SkipConversion:
                     TempUint = (TempByte1 * 256) + TempByte2
                     TempUint = TempUint + 1
                     TempByte1 = TempUint \ 256
-                    TempByte2 = TempUint - (TempUint \ 256 * 256)
+                    TempByte2 = TempUint - ((TempUint \ 256) * 256)
                     FilePut(2, TempByte1, I + 1)
                     FilePut(2, TempByte2, I + 2)
                     I = I + 2
@@ -936,7 +923,7 @@ SkipConversion:
                     TempUint = (TempByte1 * 256) + TempByte2
                     TempUint = TempUint + 1
                     TempByte1 = TempUint \ 256
-                    TempByte2 = TempUint - (TempUint \ 256 * 256)
+                    TempByte2 = TempUint - ((TempUint \ 256) * 256)
                     FilePut(2, TempByte1, I + 3)
                     FilePut(2, TempByte2, I + 4)
                     I = I + 4
@@ -946,7 +933,7 @@ SkipConversion:
                     TempUint = (TempByte1 * 256) + TempByte2
                     TempUint = TempUint + 1
                     TempByte1 = TempUint \ 256
-                    TempByte2 = TempUint - (TempUint \ 256 * 256)
+                    TempByte2 = TempUint - ((TempUint \ 256) * 256)
                     FilePut(2, TempByte1, I + 1)
                     FilePut(2, TempByte2, I + 2)
                     I = I + 2
@@ -964,6 +951,10 @@ SkipConversion:
         Dim TempK(0) As Integer
         TempK(0) = 2
         FileClose(TempK)
+        ' Binary mode doesn't shorten an existing longer file, so the saved song is cut to its length.
+        Using SavedFile As New IO.FileStream(Save1.FileName, IO.FileMode.Open)
+            SavedFile.SetLength(FileLength - 4)
+        End Using
         MsgBox("OPERATION RISTAR TO S1 DONE!")
     End Sub
 

@@ -481,6 +481,11 @@ Public Class Form4
 
                     varIntOffset = varByteSpinged * &H100 + varByteSping
 
+                    If varOriginal > varIntended Then
+                        varIntOffset = varIntOffset - (varOriginal - varIntended)
+                    Else
+                        varIntOffset = varIntOffset + (varIntended - varOriginal)
+                    End If
 
                     varByteSpinged = Int(varIntOffset / &H100)
                     varByteSping = varIntOffset - (Int(varIntOffset / &H100) * &H100)

@@ -6,7 +6,7 @@ Module Module1
     ' The question that ConvertDACFromS3K asks. Form1_Load composes it.
     Public MessageAlternativeDAC As String
     ' FileGet positions of the header pointers, entry 0 the voice pointer, for I = 0 To HeaderSize.
-    ' SetHeader0603 or SetHeader0703 fills them from positions 3 and 4 of the file.
+    ' The fixers fill them with SetHeader0603 or SetHeader0703, as positions 3 and 4 of the file say.
     Public HeaderPointer() As Long
     Public HeaderSize As Integer
     ' Parameter bytes after each coordination flag, one digit a flag from &HE0 to &HFF. Flag &HFF

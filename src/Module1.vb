@@ -54,13 +54,13 @@ Err_:
         ' Voice pointer, DAC and five FM entries of 4 bytes, then three PSG entries of 6 bytes.
         ' The header ends at offset &H30.
         HeaderPointer = New Long() {1, 7, 11, 15, 19, 23, 27, 31, 37, 43}
-        HeaderSize = 9
+        HeaderSize = UBound(HeaderPointer)
     End Sub
 
     Sub SetHeader0703()
         ' As SetHeader0603 with a sixth FM entry. The header ends at offset &H34.
         HeaderPointer = New Long() {1, 7, 11, 15, 19, 23, 27, 31, 35, 41, 47}
-        HeaderSize = 10
+        HeaderSize = UBound(HeaderPointer)
     End Sub
 
     Function HasValidHexChars(ByVal Text As String) As Boolean

@@ -90,24 +90,29 @@ Public Class Form1
 
         ' The copy is already written before an option is checked, so it exists even when none is
         ' selected. The first checked option wins.
-        Select Case True
-            Case optS1.Checked
-                S1fixing()
-            Case optS2.Checked
-                S2fixing()
-            Case optS1_3K.Checked
-                S1toS3Kfixing()
-            Case opt3K_S1.Checked
-                S3KtoS1fixing()
-            Case optS23K.Checked
-                ' This opens Form4 with Continue disabled and no entry selected, instead of fixing
-                ' here.
-                Form4.cmdContinue.Enabled = False
-                Form4.ComboBox1.SelectedIndex = -1
-                Form4.ShowDialog()
-            Case Else
-                MsgBox("Select either 'S1 to S2F', 'S2F to S1', 'S1 to S2B/S3K', 'S2B/S3K to S1' or 'S2B/S2F/S3K fix'.")
-        End Select
+        ' A fixer that fails midway leaves file 1 open, so it is closed here whatever happens.
+        Try
+            Select Case True
+                Case optS1.Checked
+                    S1fixing()
+                Case optS2.Checked
+                    S2fixing()
+                Case optS1_3K.Checked
+                    S1toS3Kfixing()
+                Case opt3K_S1.Checked
+                    S3KtoS1fixing()
+                Case optS23K.Checked
+                    ' This opens Form4 with Continue disabled and no entry selected, instead of fixing
+                    ' here.
+                    Form4.cmdContinue.Enabled = False
+                    Form4.ComboBox1.SelectedIndex = -1
+                    Form4.ShowDialog()
+                Case Else
+                    MsgBox("Select either 'S1 to S2F', 'S2F to S1', 'S1 to S2B/S3K', 'S2B/S3K to S1' or 'S2B/S2F/S3K fix'.")
+            End Select
+        Finally
+            FileClose(1)
+        End Try
     End Sub
 
     Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click

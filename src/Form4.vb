@@ -82,22 +82,27 @@ Public Class Form4
 
         ' Indices 0 and 1 (S2B and S2F) go to DoS2BS2Ffixing, and every route involving S3K goes
         ' to DoS23Kfixing.
-        Select Case ComboBox1.SelectedIndex
-            Case 0
-                DoS2BS2Ffixing()
-            Case 1
-                DoS2BS2Ffixing()
-            Case 2
-                DoS23Kfixing()
-            Case 3
-                DoS23Kfixing()
-            Case 4
-                DoS23Kfixing()
-            Case 5
-                DoS23Kfixing()
-            Case 6
-                DoS23Kfixing()
-        End Select
+        ' A fixing that fails midway leaves file 1 open, so it is closed here whatever happens.
+        Try
+            Select Case ComboBox1.SelectedIndex
+                Case 0
+                    DoS2BS2Ffixing()
+                Case 1
+                    DoS2BS2Ffixing()
+                Case 2
+                    DoS23Kfixing()
+                Case 3
+                    DoS23Kfixing()
+                Case 4
+                    DoS23Kfixing()
+                Case 5
+                    DoS23Kfixing()
+                Case 6
+                    DoS23Kfixing()
+            End Select
+        Finally
+            FileClose(1)
+        End Try
 
     End Sub
 

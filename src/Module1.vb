@@ -42,8 +42,10 @@ Err_:
     End Function
 
     Function HEX2DEC(ByVal x As String) As Long
-        ' Val stops at the first character that is not a hex digit.
+        ' Val stops at the first character that is not a hex digit. It gives up to four digits as a
+        ' signed 16-bit number, which the Long type character "&" keeps positive.
         HEX2DEC = Val("&H" & x)
+        If HEX2DEC < 0 Then HEX2DEC = Val("&H" & x & "&")
     End Function
 
     Function IsTrue(ByVal TrueOrFalse As Boolean) As Boolean

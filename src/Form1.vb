@@ -14,12 +14,9 @@ Public Class Form1
         If Open1.FileName = Nothing Then Exit Sub
         FileOpen(1, Open1.FileName, OpenMode.Binary)
         Dim TempByte1, TempByte2 As Byte
-        Dim TempI(0) As Integer
-        TempI(0) = 1
         FileGet(1, TempByte1, 3)
         FileGet(1, TempByte2, 4)
-        ' FileClose takes an array of file numbers. This closes file 1 only.
-        FileClose(TempI)
+        FileClose(1)
         ' Positions 3 and 4 (file offsets 2 and 3) must read 06 03 or 07 03. The fixers choose
         ' SetHeader0603 or SetHeader0703 from these same bytes.
         If (TempByte1 <> 6 Or TempByte2 <> 3) And (TempByte1 <> 7 Or TempByte2 <> 3) Then
@@ -64,9 +61,7 @@ Public Class Form1
             TempString = LineInput(1)
             List1.Items.Add(UCase(TempString))
         End While
-        Dim TempI(0) As Integer
-        TempI(0) = 1
-        FileClose(TempI)
+        FileClose(1)
     End Sub
 
     Private Sub cmdFix_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFix.Click
@@ -129,9 +124,7 @@ Public Class Form1
             ' these lines back.
             Print(1, List1.Items(TempLong - 1) & vbCr & vbLf)
         Next
-        Dim TempI(0) As Integer
-        TempI(0) = 1
-        FileClose(TempI)
+        FileClose(1)
     End Sub
 
     Private Sub List1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.DoubleClick
@@ -494,9 +487,7 @@ SkipConversion:
 SkipConversion:
         If chkTempo.Checked = True Then FixTempoForS2()
         If chkVoice.Checked = True Then ConvertS2Voice(1)
-        Dim TempI(0) As Integer
-        TempI(0) = 1
-        FileClose(TempI)
+        FileClose(1)
         MsgBox("FIXING DONE!")
     End Sub
 
@@ -550,9 +541,7 @@ SkipConversion:
         Next
 SkipConversion:
         If chkTempo.Checked = True Then FixTempoForS1()
-        Dim TempI(0) As Integer
-        TempI(0) = 1
-        FileClose(TempI)
+        FileClose(1)
         MsgBox("FIXING DONE!")
     End Sub
 
@@ -634,9 +623,7 @@ SkipConversion:
             ApplyFlagConversion = MsgBox("Would you like to apply S3K flag conversion?", vbYesNo) = vbYes
         End If
         If ApplyFlagConversion = True Then ConvertFlagsToS3K(1, TempLong2)
-        Dim TempI(0) As Integer
-        TempI(0) = 1
-        FileClose(TempI)
+        FileClose(1)
         MsgBox("FIXING DONE!")
     End Sub
 
@@ -734,9 +721,7 @@ SkipConversion:
             FilePut(1, TempByte2, TempLong + 1)
         Next
 SkipConversion:
-        Dim TempI(0) As Integer
-        TempI(0) = 1
-        FileClose(TempI)
+        FileClose(1)
         If MusicHasVoicePointer = True Then
             MsgBox("Original voice location for this music is 17D8 and wasn't changed. " & _
                           "You must add voice data and change this pointer manually.")
@@ -811,9 +796,7 @@ SkipConversion:
         FileGet(1, TempByte2, 4)
         If TempByte1 <> 7 Or TempByte2 <> 3 Then
             MsgBox("Channel setup 0703 was expected for Ristar music. Operation denied.", vbCritical)
-            Dim TempI(0) As Integer
-            TempI(0) = 1
-            FileClose(TempI)
+            FileClose(1)
             Exit Sub
         End If
 
@@ -834,11 +817,9 @@ SkipConversion:
             FilePut(2, TempByte1, I)
         Next
 
-        Dim TempJ(0) As Integer
-        TempJ(0) = 1
         ' Only file 1 is closed here. File 2 stays open for the header and flag passes and is
         ' closed at the end.
-        FileClose(TempJ)
+        FileClose(1)
         SetHeader0603()
 
         ' Each header pointer, read and written high byte first, moves back 4 for the dropped
@@ -953,9 +934,7 @@ SkipConversion:
             End Select
             I = I + 1
         Loop
-        Dim TempK(0) As Integer
-        TempK(0) = 2
-        FileClose(TempK)
+        FileClose(2)
         ' Binary mode doesn't shorten an existing longer file, so the saved song is cut to its length.
         Using SavedFile As New IO.FileStream(Save1.FileName, IO.FileMode.Open)
             SavedFile.SetLength(FileLength - 4)

@@ -468,12 +468,10 @@ SkipConversion:
             FileGet(1, TempByte1, TempLong)
             FileGet(1, TempByte2, TempLong + 1)
             TempUint = (TempByte1 * 256) + TempByte2
-            Dim TempUint2 As UInteger
-            TempUint2 = TempUint
             ' Both branches give the pointer's own offset, plus its signed 16-bit value, plus 1,
             ' rebased by 4992 (&H1380). Example: at offset &H20, &HFFF0 (-16) gives 32 - 15 + 4992
             ' = 5009 (&H1391), and &H0010 gives 16 + 1 + 32 + 4992 = 5041 (&H13B1).
-            Select Case TempUint2
+            Select Case TempUint
                 Case Is >= 32768
                     TempUint = TempLong - 1 - (65535 - TempUint) + 4992
                 Case Else
@@ -522,13 +520,11 @@ SkipConversion:
             FileGet(1, TempByte1, TempLong)
             FileGet(1, TempByte2, TempLong + 1)
             TempUint = (TempByte2 * 256) + TempByte1
-            Dim TempUint2 As UInteger
-            TempUint2 = TempUint
             ' This is the inverse of the S1 rule: relative = absolute - 4992 - offset - 1. A
             ' target at or before the pointer is wrapped into two's complement. Example: at offset
             ' &H20, &H13B1 gives 5041 - 33 - 4992 = 16, and &H1391 gives 65535 - (32 - 17) =
             ' &HFFF0.
-            Select Case TempUint2
+            Select Case TempUint
                 Case Is >= TempLong + 4992
                     TempUint = TempUint - TempLong - 4992
                 Case Else
@@ -597,9 +593,7 @@ SkipConversion:
             FileGet(1, TempByte1, TempLong)
             FileGet(1, TempByte2, TempLong + 1)
             TempUint = (TempByte1 * 256) + TempByte2
-            Dim TempUint2 As UInteger
-            TempUint2 = TempUint
-            Select Case TempUint2
+            Select Case TempUint
                 Case Is >= 32768
                     TempUint = TempLong - 1 - (65535 - TempUint) + TempLong2
                 Case Else
@@ -705,9 +699,7 @@ SkipConversion:
             FileGet(1, TempByte1, TempLong)
             FileGet(1, TempByte2, TempLong + 1)
             TempUint = (TempByte2 * 256) + TempByte1
-            Dim TempUint2 As UInteger
-            TempUint2 = TempUint
-            Select Case TempUint2
+            Select Case TempUint
                 ' This follows the same inverse rule as S2fixing, with the banked source address
                 ' in place of 4992.
                 Case Is >= TempLong + TempLong2
@@ -788,7 +780,6 @@ SkipConversion:
         Dim TempByte3 As Byte
         Dim FileLength As Long
         FileLength = FileLen(Open1.FileName)
-        Dim TempLong As Long
         Dim UnsignedTempLong As UInteger
 
         FileOpen(1, Open1.FileName, OpenMode.Binary)
@@ -844,8 +835,6 @@ SkipConversion:
         FileGet(2, TempByte1, 1)
         FileGet(2, TempByte2, 2)
         UnsignedTempLong = (TempByte1 * 256) + TempByte2
-
-        TempLong = FileLength - 4
 
         Do Until I >= UnsignedTempLong
             FileGet(2, TempByte3, I)
@@ -987,10 +976,8 @@ SkipConversion:
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Text = "Music Pointer Fixer " & Application.ProductVersion
-        Dim TempString As String
-        TempString = "Do you want to use alternative DAC fixing for this music?" & vbCrLf & _
-                     "(say YES if this is a music from Sonic Crackers)"
-        MessageAlternativeDAC = TempString
+        MessageAlternativeDAC = "Do you want to use alternative DAC fixing for this music?" & vbCrLf & _
+                                "(say YES if this is a music from Sonic Crackers)"
     End Sub
 
     Private Sub cmdClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClear.Click

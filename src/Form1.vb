@@ -606,14 +606,14 @@ SkipConversion:
         Next
 SkipConversion:
 
-        Dim TempBoolean2 As Boolean
+        Dim IsS2Beta As Boolean
         Dim ApplyFlagConversion As Boolean
 
         ' Flag conversion is offered only when the target isn't S2 Beta. It runs after all
         ' pointers are rewritten and gets the banked address.
-        TempBoolean2 = MsgBox("Is this music for S2 Beta?", vbYesNo) = vbYes
+        IsS2Beta = MsgBox("Is this music for S2 Beta?", vbYesNo) = vbYes
         ApplyFlagConversion = False
-        If TempBoolean2 = False Then
+        If IsS2Beta = False Then
             ApplyFlagConversion = MsgBox("Would you like to apply S3K flag conversion?", vbYesNo) = vbYes
         End If
         If ApplyFlagConversion = True Then ConvertFlagsToS3K(1, TempLong2)
@@ -780,7 +780,7 @@ SkipConversion:
         Dim TempByte3 As Byte
         Dim FileLength As Long
         FileLength = FileLen(Open1.FileName)
-        Dim UnsignedTempLong As UInteger
+        Dim VoicePointer As UInteger
 
         FileOpen(1, Open1.FileName, OpenMode.Binary)
         FileGet(1, TempByte1, 3)
@@ -834,9 +834,9 @@ SkipConversion:
         I = 49
         FileGet(2, TempByte1, 1)
         FileGet(2, TempByte2, 2)
-        UnsignedTempLong = (TempByte1 * 256) + TempByte2
+        VoicePointer = (TempByte1 * 256) + TempByte2
 
-        Do Until I >= UnsignedTempLong
+        Do Until I >= VoicePointer
             FileGet(2, TempByte3, I)
             Select Case TempByte3
                 Case &HE0 'set PSG1 treble

@@ -113,14 +113,14 @@ Public Class Form4
     ''' is opened, so none leaves it open.
     ''' </summary>
     Public Sub DoS23Kfixing()
-        Dim varByteSping As Byte
-        Dim varByteSpinged As Byte
-        Dim varByteS3K As Byte
+        Dim varLowByte As Byte
+        Dim varHighByte As Byte
+        Dim varFMChannels As Byte
 
-        Dim varS3Koffset As Long
-        Dim varSpingOffset As Long
+        Dim varBankedLocation As Long
+        Dim varPointerPosition As Long
 
-        Dim intOldVoice20 As Boolean = False
+        Dim boolKeepVoicePointer As Boolean = False
         Dim boolVoicePointerWasChanged As Boolean
         Dim boolVoicePointerWasKept As Boolean
         Dim boolLocationInRange As Boolean
@@ -147,7 +147,7 @@ Public Class Form4
             For I = 1 To 512
                 tempI = varOriginal - (I * &H8000)
                 If tempI < 0 Then
-                    varS3Koffset = varOriginal - ((I - 1) * &H8000) + &H8000
+                    varBankedLocation = varOriginal - ((I - 1) * &H8000) + &H8000
                     boolLocationInRange = True
                     Exit For
                 Else
@@ -162,7 +162,7 @@ Public Class Form4
                 Me.Close()
                 Exit Sub
             End If
-            varOriginal = varS3Koffset
+            varOriginal = varBankedLocation
         End If
 
         'if intended location is MUSIC group offset then convert it to format that spasm uses
@@ -170,7 +170,7 @@ Public Class Form4
             For I = 1 To 512
                 tempI = varIntended - (I * &H8000)
                 If tempI < 0 Then
-                    varS3Koffset = varIntended - ((I - 1) * &H8000) + &H8000
+                    varBankedLocation = varIntended - ((I - 1) * &H8000) + &H8000
                     boolLocationInRange = True
                     Exit For
                 Else
@@ -183,7 +183,7 @@ Public Class Form4
                 Me.Close()
                 Exit Sub
             End If
-            varIntended = varS3Koffset
+            varIntended = varBankedLocation
         End If
 
         'if both of them represents actually one location then exit the program
@@ -211,28 +211,28 @@ Public Class Form4
         'check original music header values
         boolVoicePointerWasChanged = False
         boolVoicePointerWasKept = False
-        intOldVoice20 = False
+        boolKeepVoicePointer = False
         ' Position 3 is the third byte, since FileGet positions count from 1, and it selects the
         ' header layout. Only 06 and 07 are handled; any other value leaves the header pointers
         ' untouched.
-        FileGet(1, varByteS3K, 3)
-        Select Case varByteS3K
+        FileGet(1, varFMChannels, 3)
+        Select Case varFMChannels
             Case &H6 : SetHeader0603()
                 For I = 0 To HeaderSize
-                    varSpingOffset = HeaderPointer(I)
-                    FileGet(1, varByteSping, varSpingOffset)
-                    FileGet(1, varByteSpinged, varSpingOffset + 1)
+                    varPointerPosition = HeaderPointer(I)
+                    FileGet(1, varLowByte, varPointerPosition)
+                    FileGet(1, varHighByte, varPointerPosition + 1)
 
                     ' Pointers are little-endian, with the low byte at the position and the high
                     ' byte at the next one.
-                    varIntOffset = varByteSpinged * &H100 + varByteSping
+                    varIntOffset = varHighByte * &H100 + varLowByte
 
                     'old voice pointer detection
-                    If varSpingOffset = &H1 And varIntOffset = &H17D8 And varOriginal <> &H1380& Then
+                    If varPointerPosition = &H1 And varIntOffset = &H17D8 And varOriginal <> &H1380& Then
                         ' When the original isn't 1380, a voice pointer of 17D8 in the first two
                         ' bytes is left unchanged. Which flag gets set depends on whether the
                         ' intended location is 1380.
-                        intOldVoice20 = True
+                        boolKeepVoicePointer = True
                         If varIntended = &H1380& Then
                             boolVoicePointerWasChanged = True
                         Else
@@ -242,7 +242,7 @@ Public Class Form4
 
                     ' Example of the shift: moving from E1234 (now 9234) to 1380 subtracts 7EB4,
                     ' so pointer 9300 becomes 144C.
-                    If intOldVoice20 = False Then ' if it's set to not change old voice pointer then see
+                    If boolKeepVoicePointer = False Then ' if it's set to not change old voice pointer then see
                         If varOriginal > varIntended Then
                             varIntOffset = varIntOffset - (varOriginal - varIntended)
                         Else
@@ -250,27 +250,27 @@ Public Class Form4
                         End If
                     End If
                     ' This is reset for every pointer, so only the 17D8 entry skips the shift.
-                    intOldVoice20 = False
+                    boolKeepVoicePointer = False
 
                     ' Split back into high and low bytes, so 144C gives 14 and 4C. The shifted
                     ' value has to stay within 0 to FFFF for both halves to fit in a Byte.
-                    varByteSpinged = Int(varIntOffset / &H100)
-                    varByteSping = varIntOffset - (Int(varIntOffset / &H100) * &H100)
+                    varHighByte = Int(varIntOffset / &H100)
+                    varLowByte = varIntOffset - (Int(varIntOffset / &H100) * &H100)
 
-                    FilePut(1, varByteSping, varSpingOffset)
-                    FilePut(1, varByteSpinged, varSpingOffset + 1)
+                    FilePut(1, varLowByte, varPointerPosition)
+                    FilePut(1, varHighByte, varPointerPosition + 1)
                 Next
             Case &H7 : SetHeader0703()
                 For I = 0 To HeaderSize
-                    varSpingOffset = HeaderPointer(I)
-                    FileGet(1, varByteSping, varSpingOffset)
-                    FileGet(1, varByteSpinged, varSpingOffset + 1)
+                    varPointerPosition = HeaderPointer(I)
+                    FileGet(1, varLowByte, varPointerPosition)
+                    FileGet(1, varHighByte, varPointerPosition + 1)
 
-                    varIntOffset = varByteSpinged * &H100 + varByteSping
+                    varIntOffset = varHighByte * &H100 + varLowByte
 
                     'old voice pointer detection
-                    If varSpingOffset = &H1 And varIntOffset = &H17D8 And varOriginal <> &H1380& Then
-                        intOldVoice20 = True
+                    If varPointerPosition = &H1 And varIntOffset = &H17D8 And varOriginal <> &H1380& Then
+                        boolKeepVoicePointer = True
                         If varIntended = &H1380& Then
                             boolVoicePointerWasChanged = True
                         Else
@@ -278,20 +278,20 @@ Public Class Form4
                         End If
                     End If
 
-                    If intOldVoice20 = False Then ' if it's set to not change old voice pointer then see
+                    If boolKeepVoicePointer = False Then ' if it's set to not change old voice pointer then see
                         If varOriginal > varIntended Then
                             varIntOffset = varIntOffset - (varOriginal - varIntended)
                         Else
                             varIntOffset = varIntOffset + (varIntended - varOriginal)
                         End If
                     End If
-                    intOldVoice20 = False
+                    boolKeepVoicePointer = False
 
-                    varByteSpinged = Int(varIntOffset / &H100)
-                    varByteSping = varIntOffset - (Int(varIntOffset / &H100) * &H100)
+                    varHighByte = Int(varIntOffset / &H100)
+                    varLowByte = varIntOffset - (Int(varIntOffset / &H100) * &H100)
 
-                    FilePut(1, varByteSping, varSpingOffset)
-                    FilePut(1, varByteSpinged, varSpingOffset + 1)
+                    FilePut(1, varLowByte, varPointerPosition)
+                    FilePut(1, varHighByte, varPointerPosition + 1)
                 Next
         End Select
 
@@ -299,19 +299,19 @@ Public Class Form4
         If Form1.chkHeader.Checked Then
             'skip other pointers
         Else
-            intOldVoice20 = False
+            boolKeepVoicePointer = False
             For I = 0 To Form1.List1.Items.Count - 1
                 ' List entries are zero-based hex offsets, and +1 turns them into FileGet
                 ' positions. Only entry "0" can therefore match the voice pointer test below.
-                varSpingOffset = HexToDec(Form1.List1.Items(I)) + 1
-                FileGet(1, varByteSping, varSpingOffset)
-                FileGet(1, varByteSpinged, varSpingOffset + 1)
+                varPointerPosition = HexToDec(Form1.List1.Items(I)) + 1
+                FileGet(1, varLowByte, varPointerPosition)
+                FileGet(1, varHighByte, varPointerPosition + 1)
 
-                varIntOffset = varByteSpinged * &H100 + varByteSping
+                varIntOffset = varHighByte * &H100 + varLowByte
 
                 'old voice pointer detection
-                If varSpingOffset = &H1 And varIntOffset = &H17D8 And varOriginal <> &H1380& Then
-                    intOldVoice20 = True
+                If varPointerPosition = &H1 And varIntOffset = &H17D8 And varOriginal <> &H1380& Then
+                    boolKeepVoicePointer = True
                     If varIntended = &H1380& Then
                         boolVoicePointerWasChanged = True
                     Else
@@ -319,20 +319,20 @@ Public Class Form4
                     End If
                 End If
 
-                If intOldVoice20 = False Then ' if it's set to not change old voice pointer then see
+                If boolKeepVoicePointer = False Then ' if it's set to not change old voice pointer then see
                     If varOriginal > varIntended Then
                         varIntOffset = varIntOffset - (varOriginal - varIntended)
                     Else
                         varIntOffset = varIntOffset + (varIntended - varOriginal)
                     End If
                 End If
-                intOldVoice20 = False
+                boolKeepVoicePointer = False
 
-                varByteSpinged = Int(varIntOffset / &H100)
-                varByteSping = varIntOffset - (Int(varIntOffset / &H100) * &H100)
+                varHighByte = Int(varIntOffset / &H100)
+                varLowByte = varIntOffset - (Int(varIntOffset / &H100) * &H100)
 
-                FilePut(1, varByteSping, varSpingOffset)
-                FilePut(1, varByteSpinged, varSpingOffset + 1)
+                FilePut(1, varLowByte, varPointerPosition)
+                FilePut(1, varHighByte, varPointerPosition + 1)
             Next
         End If
 
@@ -390,11 +390,11 @@ Public Class Form4
     ''' whether a location was in range.
     ''' </summary>
     Public Sub DoS2BS2Ffixing()
-        Dim varByteSping As Byte
-        Dim varByteSpinged As Byte
-        Dim varByteS3K As Byte
-        Dim varS3Koffset As Long
-        Dim varSpingOffset As Long
+        Dim varLowByte As Byte
+        Dim varHighByte As Byte
+        Dim varFMChannels As Byte
+        Dim varBankedLocation As Long
+        Dim varPointerPosition As Long
 
         Dim tempI As Long
         Dim varIntOffset As UInt32
@@ -419,7 +419,7 @@ Public Class Form4
             For I = 1 To 512
                 tempI = varOriginal - (I * &H8000)
                 If tempI < 0 Then
-                    varS3Koffset = varOriginal - ((I - 1) * &H8000) + &H8000
+                    varBankedLocation = varOriginal - ((I - 1) * &H8000) + &H8000
                     boolVoicePointerWasChanged = True
                     Exit For
                 Else
@@ -432,7 +432,7 @@ Public Class Form4
                 Me.Close()
                 Exit Sub
             End If
-            varOriginal = varS3Koffset
+            varOriginal = varBankedLocation
         End If
 
         'if intended location is MUSIC group offset then convert it to format that spasm uses
@@ -440,7 +440,7 @@ Public Class Form4
             For I = 1 To 512
                 tempI = varIntended - (I * &H8000)
                 If tempI < 0 Then
-                    varS3Koffset = varIntended - ((I - 1) * &H8000) + &H8000
+                    varBankedLocation = varIntended - ((I - 1) * &H8000) + &H8000
                     boolVoicePointerWasChanged = True
                     Exit For
                 Else
@@ -453,7 +453,7 @@ Public Class Form4
                 Me.Close()
                 Exit Sub
             End If
-            varIntended = varS3Koffset
+            varIntended = varBankedLocation
         End If
 
         'if both of them represents actually one location then exit the program
@@ -476,15 +476,15 @@ Public Class Form4
         'DO ALL HEADER STUFF HERE
 
         'check original music header values
-        FileGet(1, varByteS3K, 3)
-        Select Case varByteS3K
+        FileGet(1, varFMChannels, 3)
+        Select Case varFMChannels
             Case &H6 : SetHeader0603()
                 For I = 0 To HeaderSize
-                    varSpingOffset = HeaderPointer(I)
-                    FileGet(1, varByteSping, varSpingOffset)
-                    FileGet(1, varByteSpinged, varSpingOffset + 1)
+                    varPointerPosition = HeaderPointer(I)
+                    FileGet(1, varLowByte, varPointerPosition)
+                    FileGet(1, varHighByte, varPointerPosition + 1)
 
-                    varIntOffset = varByteSpinged * &H100 + varByteSping
+                    varIntOffset = varHighByte * &H100 + varLowByte
 
                     If varOriginal > varIntended Then
                         varIntOffset = varIntOffset - (varOriginal - varIntended)
@@ -492,19 +492,19 @@ Public Class Form4
                         varIntOffset = varIntOffset + (varIntended - varOriginal)
                     End If
 
-                    varByteSpinged = Int(varIntOffset / &H100)
-                    varByteSping = varIntOffset - (Int(varIntOffset / &H100) * &H100)
+                    varHighByte = Int(varIntOffset / &H100)
+                    varLowByte = varIntOffset - (Int(varIntOffset / &H100) * &H100)
 
-                    FilePut(1, varByteSping, varSpingOffset)
-                    FilePut(1, varByteSpinged, varSpingOffset + 1)
+                    FilePut(1, varLowByte, varPointerPosition)
+                    FilePut(1, varHighByte, varPointerPosition + 1)
                 Next
             Case &H7 : SetHeader0703()
                 For I = 0 To HeaderSize
-                    varSpingOffset = HeaderPointer(I)
-                    FileGet(1, varByteSping, varSpingOffset)
-                    FileGet(1, varByteSpinged, varSpingOffset + 1)
+                    varPointerPosition = HeaderPointer(I)
+                    FileGet(1, varLowByte, varPointerPosition)
+                    FileGet(1, varHighByte, varPointerPosition + 1)
 
-                    varIntOffset = varByteSpinged * &H100 + varByteSping
+                    varIntOffset = varHighByte * &H100 + varLowByte
 
                     If varOriginal > varIntended Then
                         varIntOffset = varIntOffset - (varOriginal - varIntended)
@@ -512,11 +512,11 @@ Public Class Form4
                         varIntOffset = varIntOffset + (varIntended - varOriginal)
                     End If
 
-                    varByteSpinged = Int(varIntOffset / &H100)
-                    varByteSping = varIntOffset - (Int(varIntOffset / &H100) * &H100)
+                    varHighByte = Int(varIntOffset / &H100)
+                    varLowByte = varIntOffset - (Int(varIntOffset / &H100) * &H100)
 
-                    FilePut(1, varByteSping, varSpingOffset)
-                    FilePut(1, varByteSpinged, varSpingOffset + 1)
+                    FilePut(1, varLowByte, varPointerPosition)
+                    FilePut(1, varHighByte, varPointerPosition + 1)
                 Next
         End Select
 
@@ -527,11 +527,11 @@ Public Class Form4
         Else
             For I = 0 To Form1.List1.Items.Count - 1
                 ' The +1 turns the zero-based hex offset from the list into a FileGet position.
-                varSpingOffset = HexToDec(Form1.List1.Items(I)) + 1
-                FileGet(1, varByteSping, varSpingOffset)
-                FileGet(1, varByteSpinged, varSpingOffset + 1)
+                varPointerPosition = HexToDec(Form1.List1.Items(I)) + 1
+                FileGet(1, varLowByte, varPointerPosition)
+                FileGet(1, varHighByte, varPointerPosition + 1)
 
-                varIntOffset = varByteSpinged * &H100 + varByteSping
+                varIntOffset = varHighByte * &H100 + varLowByte
 
                 If varOriginal > varIntended Then
                     varIntOffset = varIntOffset - (varOriginal - varIntended)
@@ -539,11 +539,11 @@ Public Class Form4
                     varIntOffset = varIntOffset + (varIntended - varOriginal)
                 End If
 
-                varByteSpinged = Int(varIntOffset / &H100)
-                varByteSping = varIntOffset - (Int(varIntOffset / &H100) * &H100)
+                varHighByte = Int(varIntOffset / &H100)
+                varLowByte = varIntOffset - (Int(varIntOffset / &H100) * &H100)
 
-                FilePut(1, varByteSping, varSpingOffset)
-                FilePut(1, varByteSpinged, varSpingOffset + 1)
+                FilePut(1, varLowByte, varPointerPosition)
+                FilePut(1, varHighByte, varPointerPosition + 1)
             Next
         End If
 

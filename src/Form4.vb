@@ -386,8 +386,7 @@ Public Class Form4
 
     ''' <summary>
     ''' Does the same pointer move as DoS23Kfixing for the S2B and S2F routes, but without the 17D8
-    ''' voice check or any flag or DAC conversion. Here boolVoicePointerWasChanged only records
-    ''' whether a location was in range.
+    ''' voice check or any flag or DAC conversion.
     ''' </summary>
     Public Sub DoS2BS2Ffixing()
         Dim varLowByte As Byte
@@ -401,7 +400,7 @@ Public Class Form4
 
         Dim varOriginal As Long = HexToDec(UCase(txtOriginal.Text))
         Dim varIntended As Long = HexToDec(UCase(txtIntended.Text))
-        Dim boolVoicePointerWasChanged As Boolean
+        Dim boolLocationInRange As Boolean
 
         'DO ALL CHECKS HERE FOR VALIDITY
         'if equal then exit the sub
@@ -420,14 +419,14 @@ Public Class Form4
                 tempI = varOriginal - (I * &H8000)
                 If tempI < 0 Then
                     varBankedLocation = varOriginal - ((I - 1) * &H8000) + &H8000
-                    boolVoicePointerWasChanged = True
+                    boolLocationInRange = True
                     Exit For
                 Else
-                    boolVoicePointerWasChanged = False
+                    boolLocationInRange = False
                 End If
             Next
 
-            If boolVoicePointerWasChanged = False Then
+            If boolLocationInRange = False Then
                 MsgBox("The location you typed for original location is beyond Genesis memory mapping.", MsgBoxStyle.Exclamation)
                 Me.Close()
                 Exit Sub
@@ -441,14 +440,14 @@ Public Class Form4
                 tempI = varIntended - (I * &H8000)
                 If tempI < 0 Then
                     varBankedLocation = varIntended - ((I - 1) * &H8000) + &H8000
-                    boolVoicePointerWasChanged = True
+                    boolLocationInRange = True
                     Exit For
                 Else
-                    boolVoicePointerWasChanged = False
+                    boolLocationInRange = False
                 End If
             Next
 
-            If boolVoicePointerWasChanged = False Then
+            If boolLocationInRange = False Then
                 MsgBox("The location you typed for intended location is beyond Genesis memory mapping.", MsgBoxStyle.Exclamation)
                 Me.Close()
                 Exit Sub

@@ -46,7 +46,7 @@ Public Class Form2
                     FileGet(1, High, I + 1)
                     FileGet(1, Low, I + 2)
                     ' Sonic 1 pointers are big-endian offsets relative to the command byte.
-                    JumpLocDW = CUInt(High * 256 + Low)
+                    JumpLocDW = High * 256 + Low
                     ' Values from &H8000 up count backwards, so &HFFF0 gives I - 15.
                     If JumpLocDW >= 32768 Then
                         JumpLoc = I - (65535 - JumpLocDW)
@@ -68,7 +68,7 @@ Public Class Form2
                     ' and is listed as offset I+2.
                     FileGet(1, High, I + 3)
                     FileGet(1, Low, I + 4)
-                    JumpLocDW = CUInt(High * 256 + Low)
+                    JumpLocDW = High * 256 + Low
                     If JumpLocDW >= 32768 Then
                         JumpLoc = I - (65535 - JumpLocDW)
                     Else
@@ -82,7 +82,7 @@ Public Class Form2
                 Case 248
                     FileGet(1, High, I + 1)
                     FileGet(1, Low, I + 2)
-                    JumpLocDW = CUInt(High * 256 + Low)
+                    JumpLocDW = High * 256 + Low
                     If JumpLocDW >= 32768 Then
                         JumpLoc = I - (65535 - JumpLocDW)
                     Else
@@ -119,7 +119,7 @@ Public Class Form2
                     ' Sonic 2F pointers are little-endian absolute addresses, read low byte first.
                     FileGet(1, Low, I + 1)
                     FileGet(1, High, I + 2)
-                    JumpLocDW = CUInt(High * 256 + Low)
+                    JumpLocDW = High * 256 + Low
                     ' A target counts only if it falls inside the file loaded at &H1380. For a
                     ' &H400-byte file that is &H1381 through &H177F.
                     If JumpLocDW > &H1380 And JumpLocDW < (FileLength + &H1380) Then
@@ -131,7 +131,7 @@ Public Class Form2
                 Case 247
                     FileGet(1, Low, I + 3)
                     FileGet(1, High, I + 4)
-                    JumpLocDW = CUInt(High * 256 + Low)
+                    JumpLocDW = High * 256 + Low
                     If JumpLocDW > &H1380 And JumpLocDW < (FileLength + &H1380) Then
                         Me.ListBox1.Items.Add(Hex(I + 2))
                         ItemCount = ItemCount + 1
@@ -139,7 +139,7 @@ Public Class Form2
                 Case 248
                     FileGet(1, Low, I + 1)
                     FileGet(1, High, I + 2)
-                    JumpLocDW = CUInt(High * 256 + Low)
+                    JumpLocDW = High * 256 + Low
                     If JumpLocDW > &H1380 And JumpLocDW < (FileLength + &H1380) Then
                         Me.ListBox1.Items.Add(Hex(I))
                         ItemCount = ItemCount + 1
@@ -152,7 +152,7 @@ Public Class Form2
     Sub DoS3KChecking()
         Dim StartPoint, MusByte, Low, High As Byte
         Dim JumpLocDW As UInt32
-        Dim JumpOrg, FileLength, JumpT, ROMEarth, counter As Long
+        Dim JumpOrg, FileLength, JumpT, ROMEarth As Long
         Dim result As String
         result = InputBox("Type the original location of this music.", "S2B3K scanning", "0")
         ' HexToDec returns 0 on error, so an entry of 0 ends the scan as if cancelled.
@@ -195,7 +195,7 @@ Public Class Form2
                 Case 246
                     FileGet(1, Low, I + 1)
                     FileGet(1, High, I + 2)
-                    JumpLocDW = CUInt(High * 256 + Low)
+                    JumpLocDW = High * 256 + Low
                     ' This is the same little-endian check as Sonic 2F, but against ROMEarth
                     ' instead of &H1380.
                     If JumpLocDW > ROMEarth And JumpLocDW < (FileLength + ROMEarth) Then
@@ -205,7 +205,7 @@ Public Class Form2
                 Case 247
                     FileGet(1, Low, I + 3)
                     FileGet(1, High, I + 4)
-                    JumpLocDW = CUInt(High * 256 + Low)
+                    JumpLocDW = High * 256 + Low
                     If JumpLocDW > ROMEarth And JumpLocDW < (FileLength + ROMEarth) Then
                         Me.ListBox1.Items.Add(Hex(I + 2))
                         ItemCount = ItemCount + 1
@@ -213,7 +213,7 @@ Public Class Form2
                 Case 248
                     FileGet(1, Low, I + 1)
                     FileGet(1, High, I + 2)
-                    JumpLocDW = CUInt(High * 256 + Low)
+                    JumpLocDW = High * 256 + Low
                     If JumpLocDW > ROMEarth And JumpLocDW < (FileLength + ROMEarth) Then
                         Me.ListBox1.Items.Add(Hex(I))
                         ItemCount = ItemCount + 1
@@ -227,7 +227,7 @@ Public Class Form2
         ' The main list is replaced rather than appended to, and Cancel leaves it unchanged.
         Form1.List1.Items.Clear()
         For I = 0 To ListBox1.Items.Count - 1
-            Form1.List1.Items.Add(ListBox1.Items.Item(CInt(I)))
+            Form1.List1.Items.Add(ListBox1.Items.Item(I))
         Next
         Me.Close()
     End Sub

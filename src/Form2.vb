@@ -152,7 +152,7 @@ Public Class Form2
     Sub DoS3KChecking()
         Dim StartPoint, MusByte, Low, High As Byte
         Dim JumpLocDW As UInt32
-        Dim JumpOrg, FileLength, JumpT, ROMEarth As Long
+        Dim JumpOrg, FileLength, JumpT, BankedLocation As Long
         Dim result As String
         result = InputBox("Type the original location of this music.", "S2B3K scanning", "0")
         ' HexToDec returns 0 on error, so an entry of 0 ends the scan as if cancelled.
@@ -162,21 +162,21 @@ Public Class Form2
             Exit Sub
         End If
         I = 1
-        Dim IsEarth As Boolean
-        ' This finds the first multiple of &H8000 above JumpOrg. ROMEarth becomes JumpOrg's offset
-        ' within its 32 KB bank plus &H8000, so &HF8123 gives &H8123.
+        Dim IsInRange As Boolean
+        ' This finds the first multiple of &H8000 above JumpOrg. BankedLocation becomes JumpOrg's
+        ' offset within its 32 KB bank plus &H8000, so &HF8123 gives &H8123.
         Do
             JumpT = JumpOrg - (I * &H8000) '32768
             If JumpT < 0 Then
-                ROMEarth = JumpOrg - ((I - 1) * &H8000) + &H8000
-                IsEarth = True
+                BankedLocation = JumpOrg - ((I - 1) * &H8000) + &H8000
+                IsInRange = True
                 Exit Do
             Else
-                IsEarth = False
+                IsInRange = False
             End If
             I = I + 1
         Loop Until I > &H200 '512
-        If IsEarth = False Then
+        If IsInRange = False Then
             MsgBox("The location you typed is beyond Genesis memory mapping.", MsgBoxStyle.Exclamation)
             Me.Close()
             Exit Sub
@@ -196,9 +196,9 @@ Public Class Form2
                     FileGet(1, Low, I + 1)
                     FileGet(1, High, I + 2)
                     JumpLocDW = High * 256 + Low
-                    ' This is the same little-endian check as Sonic 2F, but against ROMEarth
+                    ' This is the same little-endian check as Sonic 2F, but against BankedLocation
                     ' instead of &H1380.
-                    If JumpLocDW > ROMEarth And JumpLocDW < (FileLength + ROMEarth) Then
+                    If JumpLocDW > BankedLocation And JumpLocDW < (FileLength + BankedLocation) Then
                         Me.ListBox1.Items.Add(Hex(I))
                         ItemCount = ItemCount + 1
                     End If
@@ -206,7 +206,7 @@ Public Class Form2
                     FileGet(1, Low, I + 3)
                     FileGet(1, High, I + 4)
                     JumpLocDW = High * 256 + Low
-                    If JumpLocDW > ROMEarth And JumpLocDW < (FileLength + ROMEarth) Then
+                    If JumpLocDW > BankedLocation And JumpLocDW < (FileLength + BankedLocation) Then
                         Me.ListBox1.Items.Add(Hex(I + 2))
                         ItemCount = ItemCount + 1
                     End If
@@ -214,7 +214,7 @@ Public Class Form2
                     FileGet(1, Low, I + 1)
                     FileGet(1, High, I + 2)
                     JumpLocDW = High * 256 + Low
-                    If JumpLocDW > ROMEarth And JumpLocDW < (FileLength + ROMEarth) Then
+                    If JumpLocDW > BankedLocation And JumpLocDW < (FileLength + BankedLocation) Then
                         Me.ListBox1.Items.Add(Hex(I))
                         ItemCount = ItemCount + 1
                     End If

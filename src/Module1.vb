@@ -19,20 +19,20 @@ Module Module1
         On Error GoTo Err_
         Dim lngLength As Long
         Dim j As Long
-        Dim bytDecOut As Long
+        Dim lngDecOut As Long
         Dim dbDecimalVal As Double
         Dim i As Long
 
         lngLength = Len(sHexNumber) - 1
         For i = 0 To lngLength
-            bytDecOut = Val("&H" & Mid$(sHexNumber, lngLength - i + 1, 1))
+            lngDecOut = Val("&H" & Mid$(sHexNumber, lngLength - i + 1, 1))
             j = 1
 
             Do Until j > i
-                bytDecOut = bytDecOut * 16
+                lngDecOut = lngDecOut * 16
                 j = j + 1
             Loop
-            dbDecimalVal = dbDecimalVal + bytDecOut
+            dbDecimalVal = dbDecimalVal + lngDecOut
         Next
         HexToDec = dbDecimalVal
         Exit Function

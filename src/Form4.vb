@@ -121,7 +121,7 @@ Public Class Form4
         Dim varPointerPosition As Long
 
         Dim boolKeepVoicePointer As Boolean = False
-        Dim boolVoicePointerWasChanged As Boolean
+        Dim boolVoicePointerKeptForS2F As Boolean
         Dim boolVoicePointerWasKept As Boolean
         Dim boolLocationInRange As Boolean
 
@@ -209,7 +209,7 @@ Public Class Form4
         End If
 
         'check original music header values
-        boolVoicePointerWasChanged = False
+        boolVoicePointerKeptForS2F = False
         boolVoicePointerWasKept = False
         boolKeepVoicePointer = False
         ' Position 3 is the third byte, since FileGet positions count from 1, and it selects the
@@ -234,7 +234,7 @@ Public Class Form4
                         ' intended location is 1380.
                         boolKeepVoicePointer = True
                         If varIntended = &H1380& Then
-                            boolVoicePointerWasChanged = True
+                            boolVoicePointerKeptForS2F = True
                         Else
                             boolVoicePointerWasKept = True
                         End If
@@ -272,7 +272,7 @@ Public Class Form4
                     If varPointerPosition = &H1 And varIntOffset = &H17D8 And varOriginal <> &H1380& Then
                         boolKeepVoicePointer = True
                         If varIntended = &H1380& Then
-                            boolVoicePointerWasChanged = True
+                            boolVoicePointerKeptForS2F = True
                         Else
                             boolVoicePointerWasKept = True
                         End If
@@ -313,7 +313,7 @@ Public Class Form4
                 If varPointerPosition = &H1 And varIntOffset = &H17D8 And varOriginal <> &H1380& Then
                     boolKeepVoicePointer = True
                     If varIntended = &H1380& Then
-                        boolVoicePointerWasChanged = True
+                        boolVoicePointerKeptForS2F = True
                     Else
                         boolVoicePointerWasKept = True
                     End If
@@ -337,7 +337,7 @@ Public Class Form4
         End If
 
         'S2F voice convert without necessary pointer change
-        If boolVoicePointerWasChanged = False And chkVoice.Checked = True And varIntended = &H1380& Then
+        If boolVoicePointerKeptForS2F = False And chkVoice.Checked = True And varIntended = &H1380& Then
             ' Skipped when the 17D8 pointer was kept for a 1380 target, since the file then holds
             ' no voice data to convert.
             ConvertS2Voice(1)
@@ -346,7 +346,7 @@ Public Class Form4
         ' The two flags can't both be set, because which one is set depends only on whether the
         ' intended location is 1380.
         Select Case True
-            Case boolVoicePointerWasChanged
+            Case boolVoicePointerKeptForS2F
                 MsgBox("Original voice location for this music is 17D8 and wasn't changed. There's no voice data inside the file. You must add voice data and change this pointer manually when putting into S2.")
 
             Case boolVoicePointerWasKept
@@ -362,9 +362,9 @@ Public Class Form4
         If chkFlag.Checked = True Then
             Select Case ComboBox1.SelectedIndex
                 Case 2 : ConvertFlagsToS3K(1, varIntended)
-                ' Route 3's intended location is fixed at 1380, so WasChanged is the flag it can
+                ' Route 3's intended location is fixed at 1380, so KeptForS2F is the flag it can
                 ' set. Route 5 passes WasKept instead.
-                Case 3 : ConvertFlagsFromS3K(1, varIntended, boolVoicePointerWasChanged)
+                Case 3 : ConvertFlagsFromS3K(1, varIntended, boolVoicePointerKeptForS2F)
                 Case 4 : ConvertFlagsToS3K(1, varIntended)
                 Case 5 : ConvertFlagsFromS3K(1, varIntended, boolVoicePointerWasKept)
             End Select
@@ -373,7 +373,7 @@ Public Class Form4
         'DAC conversion
         If chkDAC.Checked = True Then
             Select Case ComboBox1.SelectedIndex
-                Case 3 : ConvertDACFromS3K(1, varIntended, boolVoicePointerWasChanged)
+                Case 3 : ConvertDACFromS3K(1, varIntended, boolVoicePointerKeptForS2F)
                 Case 5 : ConvertDACFromS3K(1, varIntended, boolVoicePointerWasKept)
             End Select
         End If
